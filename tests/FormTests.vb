@@ -68,4 +68,26 @@ Public Class FormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ConvertsFromOutlook()
+        Dim strContacts As String = Path.Combine(strFolder, "contacts.tsv")
+        File.WriteAllLines(strContacts, {
+            "FirstName" & vbTab & "LastName" & vbTab & "CompanyName" & vbTab & "MobileTelephoneNumber" & vbTab & "HomeAddressCity",
+            "Ann" & vbTab & "Lee" & vbTab & "Lee Co" & vbTab & "555-0100" & vbTab & "Hometown",
+            "Bob" & vbTab & "Stone"})
+        Environment.SetEnvironmentVariable("OUTLOOK_CONTACTS", strContacts)
+        Try
+            Assert.True(CallPrivate("ReadFromMapi", CallPrivate("RetrieveFromOutlook")))
+        Finally
+            Environment.SetEnvironmentVariable("OUTLOOK_CONTACTS", Nothing)
+        End Try
+        Dim arrAnn() As String = ReadCard("Ann Lee")
+        Assert.Equal({"N:Ann;Lee", "FN:Ann Lee", "ORG:Lee Co"}, arrAnn.Skip(2).Take(3))
+        Assert.Contains("TEL;type=CELL:555-0100", arrAnn)
+        Assert.Contains("ADR;type=HOME:;;Hometown;;;", arrAnn)
+        Dim arrBob() As String = ReadCard("Bob Stone")
+        Assert.Equal({"BEGIN:VCARD", "VERSION:3.0", "N:Bob;Stone", "FN:Bob Stone", "EMAIL:", "EMAIL:", "EMAIL:",
+                      "TEL;type=HOME:", "TEL;type=WORK:", "ADR;type=HOME:;;;;;", "ADR;type=WORK:;;;;;", "END:VCARD"}, arrBob)
+    End Sub
+
 End Class
