@@ -73,10 +73,14 @@ Public Class frmCSV2VCF
             If Me.rdbMAPI.Checked Then
                 If ReadFromMapi(RetrieveFromOutlook()) Then
                     System.Windows.Forms.MessageBox.Show("Conversion completed with no errors", "Done", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Else
+                    Return False
                 End If
             ElseIf Me.rdbCSV.Checked Then
                 If ReadFromCSV() Then
                     System.Windows.Forms.MessageBox.Show("Conversion completed with no errors", "Done", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Else
+                    Return False
                 End If
             End If
         Catch ex As Exception
@@ -172,10 +176,11 @@ Public Class frmCSV2VCF
 
             While srSource.Peek <> -1
                 strLine = srSource.ReadLine
-                ' Quotes are removed before splitting on commas, so a value that contains a comma
-                ' moves every later column one place to the right.
-                strLine = strLine.Replace("""", String.Empty)
-                arrData = strLine.Split(",")
+                ' Splits on the commas outside quotes and takes the quotes off the values, so a
+                ' value that contains a comma stays in its own column. A blank line gives no fields.
+                Dim objParser As New Microsoft.VisualBasic.FileIO.TextFieldParser(New System.IO.StringReader(strLine))
+                objParser.SetDelimiters(",")
+                arrData = If(objParser.ReadFields(), New String() {})
                 ' Rows of 9 fields or fewer are skipped. The lines below index up to column 77, so
                 ' a kept row needs at least 78 fields, or the catch ends the run with False.
                 If arrData.Length > 9 Then

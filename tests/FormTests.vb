@@ -37,6 +37,21 @@ Public Class FormTests
         Return File.ReadAllLines(Path.Combine(strFolder, strName & ".vcf"))
     End Function
 
+    ''' <summary>Writes an export of 92 quoted columns: a header row, then one row a contact.</summary>
+    Private Function WriteExport(ParamArray arrRows() As Dictionary(Of Integer, String)) As String
+        Dim strFile As String = Path.Combine(strFolder, "export.csv")
+        Dim objText As New System.Text.StringBuilder("""Title"",""First Name""" & vbCrLf)
+        For Each objRow As Dictionary(Of Integer, String) In arrRows
+            Dim arrFields(91) As String
+            For intIndex As Integer = 0 To 91
+                arrFields(intIndex) = """" & If(objRow.ContainsKey(intIndex), objRow(intIndex), "") & """"
+            Next
+            objText.Append(String.Join(",", arrFields) & vbCrLf)
+        Next
+        File.WriteAllText(strFile, objText.ToString)
+        Return strFile
+    End Function
+
     <Fact>
     Public Sub WindowOpensWithItsTitle()
         Assert.True(objForm.Visible)
@@ -88,6 +103,32 @@ Public Class FormTests
         Dim arrBob() As String = ReadCard("Bob Stone")
         Assert.Equal({"BEGIN:VCARD", "VERSION:3.0", "N:Bob;Stone", "FN:Bob Stone", "EMAIL:", "EMAIL:", "EMAIL:",
                       "TEL;type=HOME:", "TEL;type=WORK:", "ADR;type=HOME:;;;;;", "ADR;type=WORK:;;;;;", "END:VCARD"}, arrBob)
+    End Sub
+
+    <Fact>
+    Public Sub ConvertsFromCsvWithCommasInQuotedValues()
+        SetField("strSourceCSV", WriteExport(
+            New Dictionary(Of Integer, String) From {{1, "Ann"}, {3, "Lee"}, {5, "Lee, Park & Co"}, {8, "1 Work St"},
+                                                     {11, "Worktown"}, {31, "555-0101"}, {57, "ann@example.com"}},
+            New Dictionary(Of Integer, String) From {{1, "Bob"}, {3, "Stone"}, {15, "2 Home Rd"}, {18, "Hometown"},
+                                                     {37, "555-0301"}, {38, "555-0302"}, {77, "Likes tea"}}))
+        Assert.True(CallPrivate("ReadFromCSV"))
+        Assert.Equal({"BEGIN:VCARD", "VERSION:3.0", "N:Ann;Lee", "FN:Ann Lee", "ORG:Lee, Park & Co",
+                      "EMAIL:ann@example.com", "EMAIL:", "EMAIL:", "TEL;type=HOME:", "TEL;type=WORK:555-0101",
+                      "ADR;type=HOME:;;;;;;", "ADR;type=WORK:1 Work St;;;Worktown;;;", "NOTE:", "END:VCARD"}, ReadCard("Ann Lee"))
+        Assert.Equal({"BEGIN:VCARD", "VERSION:3.0", "N:Bob;Stone", "FN:Bob Stone", "EMAIL:", "EMAIL:", "EMAIL:",
+                      "TEL;type=HOME:555-0301", "TEL;type=HOME:555-0302", "TEL;type=WORK:",
+                      "ADR;type=HOME:2 Home Rd;;;Hometown;;;", "ADR;type=WORK:;;;;;;", "NOTE:Likes tea", "END:VCARD"}, ReadCard("Bob Stone"))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertFailsOnAShortRowOrWithNoSourceFile()
+        CType(Control("rdbCSV"), RadioButton).Checked = True
+        Assert.False(CallPrivate("DoConvert"))
+        Dim strFile As String = WriteExport(New Dictionary(Of Integer, String) From {{1, "Ann"}, {3, "Lee"}})
+        File.AppendAllText(strFile, String.Join(",", Enumerable.Repeat("x", 40)) & vbCrLf)
+        SetField("strSourceCSV", strFile)
+        Assert.False(CallPrivate("DoConvert"))
     End Sub
 
 End Class
