@@ -219,8 +219,8 @@ Public Class frmCSV2VCF
             End While
             srSource.Close()
         Catch ex As Exception
-            swDest.Close()
-            srSource.Close()
+            If swDest IsNot Nothing Then swDest.Close()
+            If srSource IsNot Nothing Then srSource.Close()
             Return False
         End Try
         Return True
@@ -270,7 +270,7 @@ Public Class frmCSV2VCF
                 Me.prgConvert.PerformStep()
             Next
         Catch ex As Exception
-            swDest.Close()
+            If swDest IsNot Nothing Then swDest.Close()
             Return False
         End Try
         Return True
@@ -280,7 +280,11 @@ Public Class frmCSV2VCF
         ' The file name is built from contact name fields, so it is resolved and checked against
         ' the destination folder before anything is written. The base path keeps its trailing "\"
         ' so that a sibling folder sharing the prefix, such as "C:\Out2" against "C:\Out", does
-        ' not pass. The exception reaches the caller's catch, which returns False.
+        ' not pass. With no folder selected, the path would lead to the drive root, so that throws
+        ' too. The exception reaches the caller's catch, which returns False.
+        If String.IsNullOrEmpty(Me.strDestinationPath) Then
+            Throw New System.IO.IOException("No destination folder is selected.")
+        End If
         Dim strPath As String = Me.strDestinationPath & "\" & strFilename & ".vcf"
         Dim strBase As String = System.IO.Path.GetFullPath(Me.strDestinationPath & "\")
         Dim strFull As String = System.IO.Path.GetFullPath(strPath)

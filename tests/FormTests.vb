@@ -122,12 +122,15 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub ConvertFailsOnAShortRowOrWithNoSourceFile()
+    Public Sub ConvertFailsOnAShortRowOrWithNoSourceFileOrFolder()
         CType(Control("rdbCSV"), RadioButton).Checked = True
         Assert.False(CallPrivate("DoConvert"))
         Dim strFile As String = WriteExport(New Dictionary(Of Integer, String) From {{1, "Ann"}, {3, "Lee"}})
-        File.AppendAllText(strFile, String.Join(",", Enumerable.Repeat("x", 40)) & vbCrLf)
         SetField("strSourceCSV", strFile)
+        SetField("strDestinationPath", Nothing)
+        Assert.False(CallPrivate("ReadFromCSV"))
+        SetField("strDestinationPath", strFolder)
+        File.AppendAllText(strFile, String.Join(",", Enumerable.Repeat("x", 40)) & vbCrLf)
         Assert.False(CallPrivate("DoConvert"))
     End Sub
 
