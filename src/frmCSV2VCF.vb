@@ -90,9 +90,9 @@ Public Class frmCSV2VCF
     End Function
 
     Private Function RetrieveFromOutlook() As ArrayList
-        Dim oReturnStatus As Boolean = True
+        Dim oOutlookWasRunning As Boolean = True
         Dim oOutlook = Nothing
-        Dim oRecipients, oContacts, oNameSpace As Object
+        Dim oContactsFolder, oContacts, oNameSpace As Object
         Try
             ' GetObject with no path attaches to an Outlook instance that is already running. Only
             ' when none is found is a new one created, and the flag records this so that Quit
@@ -100,12 +100,12 @@ Public Class frmCSV2VCF
             oOutlook = GetObject(, "Outlook.Application")
         Catch ex As Exception
             oOutlook = CreateObject("Outlook.Application")
-            oReturnStatus = False
+            oOutlookWasRunning = False
         End Try
         oNameSpace = oOutlook.GetNameSpace("MAPI")
         ' 10 is olFolderContacts, the user's default Contacts folder.
-        oRecipients = oNameSpace.GetDefaultFolder(10)
-        oContacts = oRecipients.Items
+        oContactsFolder = oNameSpace.GetDefaultFolder(10)
+        oContacts = oContactsFolder.Items
         ' Sets the progress maximum for ReadFromMapi. That is safe because this call is the
         ' argument to ReadFromMapi, so it runs first.
         Me.prgConvert.Maximum = oContacts.Count
@@ -139,11 +139,11 @@ Public Class frmCSV2VCF
             oTempData.Add(oItem.BusinessAddressCountry)
             oReturn.Add(oTempData)
         Next
-        If Not oReturnStatus Then
+        If Not oOutlookWasRunning Then
             oOutlook.Quit()
         End If
         oContacts = Nothing
-        oRecipients = Nothing
+        oContactsFolder = Nothing
         oNameSpace = Nothing
         oOutlook = Nothing
         Return oReturn
