@@ -150,7 +150,6 @@ Public Class frmCSV2VCF
     End Function
 
     Private Function ReadFromCSV() As Boolean
-        Dim vstrLine As String
         Dim strLine As String = ""
         Dim srSource As System.IO.StreamReader = Nothing
         Dim swDest As System.IO.StreamWriter = Nothing
@@ -161,11 +160,9 @@ Public Class frmCSV2VCF
             ' same encoding.
             srSource = New System.IO.StreamReader(Me.strSourceCSV, System.Text.Encoding.Default)
 
-            vstrLine = srSource.ReadToEnd
-
             ' This full read only counts lines to size the progress bar. The stream is then
             ' rewound and read again line by line.
-            Dim arrContacts() As String = vstrLine.Split(vbCrLf)
+            Dim arrContacts() As String = srSource.ReadToEnd.Split(vbCrLf)
             Me.prgConvert.Maximum = arrContacts.Length
             srSource.BaseStream.Position = 0
 
